@@ -1,0 +1,59 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
+
+    'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
+    'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
+    'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+    Me.Button1 = New System.Windows.Forms.Button()
+    Me.Button2 = New System.Windows.Forms.Button()
+    Me.SuspendLayout()
+    '
+    'Button1
+    '
+    Me.Button1.Location = New System.Drawing.Point(12, 12)
+    Me.Button1.Name = "Button1"
+    Me.Button1.Size = New System.Drawing.Size(179, 44)
+    Me.Button1.TabIndex = 0
+    Me.Button1.Text = "Access aufrufen"
+    Me.Button1.UseVisualStyleBackColor = True
+    '
+    'Button2
+    '
+    Me.Button2.Location = New System.Drawing.Point(12, 62)
+    Me.Button2.Name = "Button2"
+    Me.Button2.Size = New System.Drawing.Size(179, 45)
+    Me.Button2.TabIndex = 1
+    Me.Button2.Text = "Beenden"
+    Me.Button2.UseVisualStyleBackColor = True
+    '
+    'Form1
+    '
+    Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+    Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+    Me.ClientSize = New System.Drawing.Size(284, 123)
+    Me.Controls.Add(Me.Button2)
+    Me.Controls.Add(Me.Button1)
+    Me.Name = "Form1"
+    Me.Text = "Access Demo"
+    Me.ResumeLayout(False)
+
+  End Sub
+  Friend WithEvents Button1 As System.Windows.Forms.Button
+  Friend WithEvents Button2 As System.Windows.Forms.Button
+
+End Class
