@@ -27,6 +27,12 @@ Namespace Microsoft.Office.Interop.Access
             Return liste.Find(Function(x) CObj(x).Name = CStr(name))
         End Function
 
+        ' The item of that name; where there is none, Access's error nummer with text.
+        Friend Function Gefunden(Of T As Class)(liste As List(Of T), name As Object, nummer As Integer, text As String) As T
+            Gefunden = NachName(liste, name)
+            If Gefunden Is Nothing Then Throw Fehler(nummer, text)
+        End Function
+
         ' Access's own errors reach Visual Basic with their number in Err.Number.
         Friend Function Fehler(nummer As Integer, text As String) As COMException
             Return New COMException(text, &H800A0000 Or nummer)
@@ -84,9 +90,7 @@ Namespace Microsoft.Office.Interop.Access
         End Sub
 
         Friend Function Formular(name As String, nummer As Integer) As FormClass
-            Dim frm = NachName(_datenbank, name)
-            If frm Is Nothing Then Throw Fehler(nummer, "Das Formular '" & name & "' gibt es in der Datenbank nicht.")
-            Return frm
+            Return Gefunden(_datenbank, name, nummer, "Das Formular '" & name & "' gibt es in der Datenbank nicht.")
         End Function
     End Class
 
@@ -124,8 +128,7 @@ Namespace Microsoft.Office.Interop.Access
 
         Default Public ReadOnly Property Item(index As Object) As Form
             Get
-                Item = NachName(Liste, index)
-                If Item Is Nothing Then Throw Fehler(2450, "Das Formular '" & CStr(index) & "' ist nicht geöffnet.")
+                Return Gefunden(Liste, index, 2450, "Das Formular '" & CStr(index) & "' ist nicht geöffnet.")
             End Get
         End Property
 
@@ -191,8 +194,7 @@ Namespace Microsoft.Office.Interop.Access
 
         Default Public ReadOnly Property Item(index As Object) As Control
             Get
-                Item = NachName(Liste, index)
-                If Item Is Nothing Then Throw Fehler(2465, "Das Steuerelement '" & CStr(index) & "' gibt es nicht.")
+                Return Gefunden(Liste, index, 2465, "Das Steuerelement '" & CStr(index) & "' gibt es nicht.")
             End Get
         End Property
     End Class
