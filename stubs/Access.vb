@@ -122,20 +122,21 @@ Namespace Microsoft.Office.Interop.Access
 
     ''' <summary>The open forms.</summary>
     Public Class Forms
-        Implements IEnumerable
-
         Friend ReadOnly Liste As New List(Of Form)
 
-        Default Public ReadOnly Property Item(index As Object) As Form
+        Public ReadOnly Property Count As Integer
             Get
-                Return Gefunden(Liste, index, 2450, "Das Formular '" & CStr(index) & "' ist nicht geöffnet.")
+                Return Liste.Count
             End Get
         End Property
 
-        ' A copy, so that forms can be closed while they are enumerated.
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Liste.ToArray().GetEnumerator()
-        End Function
+        ''' <summary>The open form of that name, or at that position from 0.</summary>
+        Default Public ReadOnly Property Item(index As Object) As Form
+            Get
+                If TypeOf index Is Integer Then Return Liste(index)
+                Return Gefunden(Liste, index, 2450, "Das Formular '" & CStr(index) & "' ist nicht geöffnet.")
+            End Get
+        End Property
     End Class
 
     <InterfaceType(ComInterfaceType.InterfaceIsIDispatch)>

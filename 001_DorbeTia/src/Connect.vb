@@ -85,6 +85,7 @@ Public Class Connect
         _combo1.RowSource = ""
         ' A trailing line break leaves an empty last item: "A" followed by CrLf becomes "A;".
         Dim NewText As String = MyText.TextBox1.Text.Replace(vbCrLf, ";")
+        MyText.Dispose()
         _combo1.RowSource = NewText
     End Sub
     

@@ -17,7 +17,9 @@ Public Class Form1
 
     objAccess.OpenCurrentDatabase(sPfad)
 
-    For Each objForm In objAccess.Forms
+    ' Closed from the last form back, as each close takes the form out of Forms.
+    For i As Integer = objAccess.Forms.Count - 1 To 0 Step -1
+      objForm = objAccess.Forms(i)
       objAccess.DoCmd.Close(Microsoft.Office.Interop.Access.AcObjectType.acForm, objForm.Name, Microsoft.Office.Interop.Access.AcCloseSave.acSaveNo)
     Next
 
