@@ -23,7 +23,7 @@ Public Class Form1
       objAccess.DoCmd.Close(Microsoft.Office.Interop.Access.AcObjectType.acForm, objForm.Name, Microsoft.Office.Interop.Access.AcCloseSave.acSaveNo)
     Next
 
-    ' After the loop objForm still holds the last form enumerated, or Nothing when no form was
+    ' After the loop objForm still holds the last form closed, or Nothing when no form was
     ' open, so only that reference is released here.
     If Not objForm Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objForm)
 
